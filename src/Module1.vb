@@ -1,0 +1,51 @@
+Imports System.Speech.Synthesis
+Imports System.Threading
+
+Module Module1
+    Private VoiceText As String = ""
+    Friend Sp_Voice As SpeechSynthesizer = New SpeechSynthesizer()
+    'JPによる読み上げ
+    Friend Sub Voice(Vo As String)
+        If Vo = "" Then Exit Sub
+        If Form1.Check_Voice.Checked = True Then Exit Sub '伝達通知を読み上げないのであれば終了
+
+        On Error Resume Next
+
+        VoiceText = Vo
+
+        Dim mainThread As Thread = New Thread(AddressOf ThreadMethod)
+        mainThread.Start()
+    End Sub
+    Friend Sub ThreadMethod()
+
+        On Error Resume Next
+
+        Sp_Voice.Speak(VoiceText)
+    End Sub
+
+    Public Function StrCount(ByVal ss1 As String, ByVal ss2 As String) As Integer
+
+        Dim ss As Integer
+        Dim cnt As Integer
+        Dim ps As Integer
+        ' An empty search string would make InStr match at every position and the loop would never
+        ' end.
+        If Len(ss2) < 1 Then Return 0
+
+        cnt = 0
+        ss = 1
+
+        Do
+            ps = InStr(ss, ss1, ss2)
+            If ps = 0 Then Exit Do
+            ' Skipping past the whole match counts only non-overlapping hits, so "aaaa" with "aa"
+            ' gives 2.
+            ss = ps + Len(ss2)
+            cnt = cnt + 1
+        Loop
+
+        StrCount = cnt
+
+    End Function
+
+End Module
