@@ -441,6 +441,44 @@ Public Class Form1
     End Sub
 
     '-------------------------------------------------------------------------
+    '　フオルム８
+    '-------------------------------------------------------------------------
+    Private Sub Sw8_Click(sender As Object, e As EventArgs) Handles Sw8.Click
+        Try
+            If Sw8.BackColor = Color.Blue Then
+                Sw8.BackColor = Color.Red
+                SerialPort1.WriteLine("S81" & vbCrLf)
+                Voice("スイッチ ８１送信")
+            Else
+                Sw8.BackColor = Color.Blue
+                SerialPort1.WriteLine("S80" & vbCrLf)
+                Voice("スイッチ ８０送信")
+            End If
+        Catch ex As Exception
+            MsgBox("★　「スイッチ　８　クリック」で次のエラーがありました。" & ControlChars.CrLf & ex.Message)
+        End Try
+    End Sub
+
+    '-------------------------------------------------------------------------
+    '　フオルム９
+    '-------------------------------------------------------------------------
+    Private Sub Sw9_Click(sender As Object, e As EventArgs) Handles Sw9.Click
+        Try
+            If Sw9.BackColor = Color.Blue Then
+                Sw9.BackColor = Color.Red
+                SerialPort1.WriteLine("S91" & vbCrLf)
+                Voice("スイッチ ９１送信")
+            Else
+                Sw9.BackColor = Color.Blue
+                SerialPort1.WriteLine("S90" & vbCrLf)
+                Voice("スイッチ ９０送信")
+            End If
+        Catch ex As Exception
+            MsgBox("★　「スイッチ　９　クリック」で次のエラーがありました。" & ControlChars.CrLf & ex.Message)
+        End Try
+    End Sub
+
+    '-------------------------------------------------------------------------
     '　フオルム０右クリック
     '-------------------------------------------------------------------------
     Private Sub Sw0_MouseUp(sender As Object, e As MouseEventArgs) Handles Sw0.MouseUp

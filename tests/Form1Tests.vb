@@ -154,9 +154,9 @@ Public Class Form1Tests
         WriteConfig("PortNo", "3", "BaudRate", "9600,N,8,1")
         StartDevice("COM3")
         Dim form As Form1 = StartForm()
-        Dim switches() As Button = {form.Sw0, form.Sw1, form.Sw2, form.Sw3, form.Sw4, form.Sw5, form.Sw6, form.Sw7}
+        Dim switches() As Button = {form.Sw0, form.Sw1, form.Sw2, form.Sw3, form.Sw4, form.Sw5, form.Sw6, form.Sw7, form.Sw8, form.Sw9}
 
-        For n As Integer = 0 To 7
+        For n As Integer = 0 To 9
             Dim onCommand As String = "S" & n & "1", offCommand As String = "S" & n & "0"
             switches(n).PerformClick()
             Assert.Equal(Color.Red, switches(n).BackColor)
