@@ -292,6 +292,7 @@ Partial Class Form1
         Me.ClientSize = New System.Drawing.Size(200, 175)
         Me.Controls.Add(Me.TabControl1)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "Form1"

@@ -66,6 +66,7 @@ Public Class Form1
 
         Try
 
+            Call But_ToKankyou_Click()          '使用環境を保存
             ' DTR is dropped before the port is closed.
             SerialPort1.DtrEnable = False
             SerialPort1.Close()
@@ -79,12 +80,15 @@ Public Class Form1
     Private Sub MAIN_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.Escape
-                ' This runs after StartChk is set, so reloading here fires the change handlers and
-                ' writes the file back. If the port is already open, the reopen step only reports
-                ' it, so new port settings do not take effect this way.
+                ' StartChk is cleared while the file is read, so the change handlers that the
+                ' reload fires do not write it back. If the port is already open, the reopen step
+                ' only reports it, so new port settings do not take effect this way.
+                StartChk = ""
                 Call ReadKankyou()
+                StartChk = "1"
 
             Case Keys.F1
+                Call But_Help_Click(sender, e)
         End Select
 
     End Sub
@@ -244,7 +248,7 @@ Public Class Form1
                     If InStr(fkey, "<Location_H:") > 0 AndAlso InStr(fkey, "<EOR>") > 0 Then
                         fst = InStr(fkey, ":") + 1 : fed = InStr(fkey, ">") : Fn_len = Mid(fkey, fst, fed - fst)
                         Location_H = Mid(fkey, InStr(fkey, ">") + 1, Fn_len)
-                        If Location_H = "" Then Me.Height = 214
+                        If Location_H = "" Then Location_H = "214"
                     End If
 
                 End If

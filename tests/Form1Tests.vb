@@ -210,4 +210,49 @@ Public Class Form1Tests
         Assert.True(nextStart.SerialPort1.IsOpen)
         Assert.Equal(0, BoxesClosed)
     End Sub
+
+    <Fact>
+    Public Sub Escape_RereadsTheConfigAndWritesNothing()
+        WriteConfig("TopDisp", "1", "PortNo", "3", "BaudRate", "9600,N,8,1")
+        StartDevice("COM3")
+        Dim form As Form1 = StartForm()
+        WriteConfig("Sw6", "Fan", "TopDisp", "0", "PortNo", "4", "BaudRate", "9600,N,8,1")
+        Dim edited As String = ReadConfig()
+
+        ' Esc arrives, as a key does, at the focused switch.
+        CallPrivate(form.Sw0, "WndProc", Message.Create(form.Sw0.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
+
+        Assert.Equal("Fan", form.Sw6.Text)
+        Assert.False(form.Check_TopDisp.Checked)
+        Assert.Equal(edited, ReadConfig())
+        ' The one box says that the port is open already.
+        Assert.Equal(1, BoxesClosed)
+    End Sub
+
+    <Fact>
+    Public Sub Close_SavesThePositionAndClosesThePort()
+        WriteConfig("PortNo", "3", "BaudRate", "9600,N,8,1")
+        StartDevice("COM3")
+        Dim form As Form1 = StartForm()
+        form.Location = New Point(123, 77)
+        form.Height = 230
+
+        form.Close()
+
+        Assert.False(form.SerialPort1.IsOpen)
+        Dim saved As String = ReadConfig()
+        Assert.Contains("<Location_X:3>123<EOR>", saved)
+        Assert.Contains("<Location_Y:2>77<EOR>", saved)
+        Assert.Contains("<Location_H:3>230<EOR>", saved)
+    End Sub
+
+    <Fact>
+    Public Sub EmptyHeightRecord_GivesTheDefaultHeight()
+        WriteConfig("PortNo", "3", "BaudRate", "9600,N,8,1", "Location_H", "")
+        StartDevice("COM3")
+        Dim form As Form1 = StartForm()
+
+        Assert.Equal(214, form.Height)
+        Assert.Equal(0, BoxesClosed)
+    End Sub
 End Class
