@@ -85,6 +85,19 @@ Public Class Form1Tests
         Return form
     End Function
 
+    ' Starts Form1 with the switch controller stand-in on COM3, which the records name.
+    Private Function StartWithDevice(ParamArray tagsAndValues() As String) As Form1
+        WriteConfig(tagsAndValues.Concat({"PortNo", "3", "BaudRate", "9600,N,8,1"}).ToArray())
+        StartDevice("COM3")
+        Return StartForm()
+    End Function
+
+    ' Once the device's reply is there, hands it to the handler, as Mono's SerialPort does not.
+    Private Sub ReceiveReply(form As Form1)
+        WaitFor(Function() form.SerialPort1.BytesToRead >= 5)
+        CallPrivate(form, "SerialPort1_DataReceived", form.SerialPort1, Nothing)
+    End Sub
+
     Private Sub CloseBoxes(sender As Object, e As EventArgs)
         For Each box As Form In Application.OpenForms.Cast(Of Form).ToList()
             If TypeOf box Is Form1 Then Continue For
@@ -151,9 +164,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub SwitchClicks_SendOnThenOff()
-        WriteConfig("PortNo", "3", "BaudRate", "9600,N,8,1")
-        StartDevice("COM3")
-        Dim form As Form1 = StartForm()
+        Dim form As Form1 = StartWithDevice()
         Dim switches() As Button = {form.Sw0, form.Sw1, form.Sw2, form.Sw3, form.Sw4, form.Sw5, form.Sw6, form.Sw7, form.Sw8, form.Sw9}
 
         For n As Integer = 0 To 9
@@ -169,28 +180,22 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub DeviceReply_ColoursTheSwitch()
-        WriteConfig("PortNo", "3", "BaudRate", "9600,N,8,1")
-        StartDevice("COM3")
-        Dim form As Form1 = StartForm()
+        Dim form As Form1 = StartWithDevice()
 
         form.Sw4.PerformClick()
-        WaitFor(Function() form.SerialPort1.BytesToRead >= 5)
-        CallPrivate(form, "SerialPort1_DataReceived", form.SerialPort1, Nothing)
+        ReceiveReply(form)
         Assert.Equal(Color.Brown, form.Sw4.BackColor)
 
         ' The device reports off for a switch that shows on.
         form.SerialPort1.WriteLine("S40")
-        WaitFor(Function() form.SerialPort1.BytesToRead >= 5)
-        CallPrivate(form, "SerialPort1_DataReceived", form.SerialPort1, Nothing)
+        ReceiveReply(form)
         Assert.Equal(Color.Blue, form.Sw4.BackColor)
     End Sub
 
     <Fact>
     Public Sub Settings_AreSavedAtOnceAndReadBackAtTheNextStart()
-        WriteConfig("TopDisp", "1", "PortNo", "3", "BaudRate", "9600,N,8,1")
-        StartDevice("COM3")
+        Dim form As Form1 = StartWithDevice("TopDisp", "1")
         StartDevice("COM5")
-        Dim form As Form1 = StartForm()
 
         InputAnswer = "Pump"
         CallPrivate(form.Sw2, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
@@ -213,9 +218,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Escape_RereadsTheConfigAndWritesNothing()
-        WriteConfig("TopDisp", "1", "PortNo", "3", "BaudRate", "9600,N,8,1")
-        StartDevice("COM3")
-        Dim form As Form1 = StartForm()
+        Dim form As Form1 = StartWithDevice("TopDisp", "1")
         WriteConfig("Sw6", "Fan", "TopDisp", "0", "PortNo", "4", "BaudRate", "9600,N,8,1")
         Dim edited As String = ReadConfig()
 
@@ -231,9 +234,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Close_SavesThePositionAndClosesThePort()
-        WriteConfig("PortNo", "3", "BaudRate", "9600,N,8,1")
-        StartDevice("COM3")
-        Dim form As Form1 = StartForm()
+        Dim form As Form1 = StartWithDevice()
         form.Location = New Point(123, 77)
         form.Height = 230
 
@@ -248,9 +249,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub EmptyHeightRecord_GivesTheDefaultHeight()
-        WriteConfig("PortNo", "3", "BaudRate", "9600,N,8,1", "Location_H", "")
-        StartDevice("COM3")
-        Dim form As Form1 = StartForm()
+        Dim form As Form1 = StartWithDevice("Location_H", "")
 
         Assert.Equal(214, form.Height)
         Assert.Equal(0, BoxesClosed)
