@@ -32,13 +32,16 @@ Public Class Form1
         ' responsive. Errors on that thread are ignored.
         On Error Resume Next
         VoiceText = Vo
-        ' The thread reads the shared VoiceText field when it runs, not the argument passed here.
+        ' The text is handed to the thread, so a notice that follows at once does not replace it.
         Dim t As New System.Threading.Thread(AddressOf ThreadMethod)
-        t.Start()
+        t.Start(Vo)
     End Sub
-    Friend Sub ThreadMethod()
+    Friend Sub ThreadMethod(Vo As Object)
         On Error Resume Next
-        Sp.Speak(VoiceText)
+        ' One synthesizer serves all threads, so notices are spoken one at a time.
+        SyncLock Sp
+            Sp.Speak(Vo)
+        End SyncLock
     End Sub
     '-------------------------------------------------------------------------
     '　プログラム開始行
@@ -117,12 +120,13 @@ Public Class Form1
         Dim fst As Integer = 0
         Dim fed As Integer = 0
         Dim Fn_len As Integer = 0
+        Dim fs As System.IO.StreamReader = Nothing
         Try
             ' Ful_name is relative, so the file is looked up in the current working directory. The
             ' encoding must match the one used by But_ToKankyou_Click. A missing or unreadable
             ' file lands in the Catch, is announced and shown, and the port open below still runs
             ' with the field values.
-            Dim fs As New System.IO.StreamReader(Ful_name, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            fs = New System.IO.StreamReader(Ful_name, System.Text.Encoding.GetEncoding("Shift-JIS"))
             Do Until fs.Peek() < 0
                 fkey = fs.ReadLine
                 ' Only lines starting with "<" are records, so the header written by
@@ -256,6 +260,9 @@ Public Class Form1
             Loop
             fs.Close()
         Catch ex As Exception
+            ' A record that fails to convert ends the read here; the file is let go so that later
+            ' saves can write it.
+            If fs IsNot Nothing Then fs.Close()
             Voice("環境設定からの読み込みに失敗しました")
             MsgBox("★　「環境設定読込」で次のエラーがありました。" & ControlChars.CrLf & ex.Message)
         End Try
@@ -296,14 +303,15 @@ Public Class Form1
             ' by DataReceived when the device reports on, both make the next click send the off
             ' command.
             If Sw0.BackColor = Color.Blue Then
-                Sw0.BackColor = Color.Red
                 ' The command is S, switch digit, state digit. WriteLine also appends the port's
-                ' NewLine after the CR LF already in the string.
+                ' NewLine after the CR LF already in the string. The colour changes only once the
+                ' command is written.
                 SerialPort1.WriteLine("S01" & vbCrLf)
+                Sw0.BackColor = Color.Red
                 Voice("スイッチ ゼロ １ 送信")
             Else
-                Sw0.BackColor = Color.Blue
                 SerialPort1.WriteLine("S00" & vbCrLf)
+                Sw0.BackColor = Color.Blue
                 Voice("スイッチ ゼロ ゼロ 送信")
             End If
         Catch ex As Exception
@@ -317,12 +325,12 @@ Public Class Form1
     Private Sub Sw1_Click(sender As Object, e As EventArgs) Handles Sw1.Click
         Try
             If Sw1.BackColor = Color.Blue Then
-                Sw1.BackColor = Color.Red
                 SerialPort1.WriteLine("S11" & vbCrLf)
+                Sw1.BackColor = Color.Red
                 Voice("スイッチ １１送信")
             Else
-                Sw1.BackColor = Color.Blue
                 SerialPort1.WriteLine("S10" & vbCrLf)
+                Sw1.BackColor = Color.Blue
                 Voice("スイッチ １０送信")
             End If
         Catch ex As Exception
@@ -336,12 +344,12 @@ Public Class Form1
     Private Sub Sw2_Click(sender As Object, e As EventArgs) Handles Sw2.Click
         Try
             If Sw2.BackColor = Color.Blue Then
-                Sw2.BackColor = Color.Red
                 SerialPort1.WriteLine("S21" & vbCrLf)
+                Sw2.BackColor = Color.Red
                 Voice("スイッチ ２１送信")
             Else
-                Sw2.BackColor = Color.Blue
                 SerialPort1.WriteLine("S20" & vbCrLf)
+                Sw2.BackColor = Color.Blue
                 Voice("スイッチ ２０送信")
             End If
         Catch ex As Exception
@@ -355,12 +363,12 @@ Public Class Form1
     Private Sub Sw3_Click(sender As Object, e As EventArgs) Handles Sw3.Click
         Try
             If Sw3.BackColor = Color.Blue Then
-                Sw3.BackColor = Color.Red
                 SerialPort1.WriteLine("S31" & vbCrLf)
+                Sw3.BackColor = Color.Red
                 Voice("スイッチ ３１送信")
             Else
-                Sw3.BackColor = Color.Blue
                 SerialPort1.WriteLine("S30" & vbCrLf)
+                Sw3.BackColor = Color.Blue
                 Voice("スイッチ ３０送信")
             End If
         Catch ex As Exception
@@ -374,12 +382,12 @@ Public Class Form1
     Private Sub Sw4_Click(sender As Object, e As EventArgs) Handles Sw4.Click
         Try
             If Sw4.BackColor = Color.Blue Then
-                Sw4.BackColor = Color.Red
                 SerialPort1.WriteLine("S41" & vbCrLf)
+                Sw4.BackColor = Color.Red
                 Voice("スイッチ ４１送信")
             Else
-                Sw4.BackColor = Color.Blue
                 SerialPort1.WriteLine("S40" & vbCrLf)
+                Sw4.BackColor = Color.Blue
                 Voice("スイッチ ４０送信")
             End If
         Catch ex As Exception
@@ -393,12 +401,12 @@ Public Class Form1
     Private Sub Sw5_Click(sender As Object, e As EventArgs) Handles Sw5.Click
         Try
             If Sw5.BackColor = Color.Blue Then
-                Sw5.BackColor = Color.Red
                 SerialPort1.WriteLine("S51" & vbCrLf)
+                Sw5.BackColor = Color.Red
                 Voice("スイッチ ５１送信")
             Else
-                Sw5.BackColor = Color.Blue
                 SerialPort1.WriteLine("S50" & vbCrLf)
+                Sw5.BackColor = Color.Blue
                 Voice("スイッチ ５０送信")
             End If
         Catch ex As Exception
@@ -412,12 +420,12 @@ Public Class Form1
     Private Sub Sw6_Click(sender As Object, e As EventArgs) Handles Sw6.Click
         Try
             If Sw6.BackColor = Color.Blue Then
-                Sw6.BackColor = Color.Red
                 SerialPort1.WriteLine("S61" & vbCrLf)
+                Sw6.BackColor = Color.Red
                 Voice("スイッチ ６１送信")
             Else
-                Sw6.BackColor = Color.Blue
                 SerialPort1.WriteLine("S60" & vbCrLf)
+                Sw6.BackColor = Color.Blue
                 Voice("スイッチ ６０送信")
             End If
         Catch ex As Exception
@@ -431,12 +439,12 @@ Public Class Form1
     Private Sub Sw7_Click(sender As Object, e As EventArgs) Handles Sw7.Click
         Try
             If Sw7.BackColor = Color.Blue Then
-                Sw7.BackColor = Color.Red
                 SerialPort1.WriteLine("S71" & vbCrLf)
+                Sw7.BackColor = Color.Red
                 Voice("スイッチ ７１送信")
             Else
-                Sw7.BackColor = Color.Blue
                 SerialPort1.WriteLine("S70" & vbCrLf)
+                Sw7.BackColor = Color.Blue
                 Voice("スイッチ ７０送信")
             End If
         Catch ex As Exception
@@ -450,12 +458,12 @@ Public Class Form1
     Private Sub Sw8_Click(sender As Object, e As EventArgs) Handles Sw8.Click
         Try
             If Sw8.BackColor = Color.Blue Then
-                Sw8.BackColor = Color.Red
                 SerialPort1.WriteLine("S81" & vbCrLf)
+                Sw8.BackColor = Color.Red
                 Voice("スイッチ ８１送信")
             Else
-                Sw8.BackColor = Color.Blue
                 SerialPort1.WriteLine("S80" & vbCrLf)
+                Sw8.BackColor = Color.Blue
                 Voice("スイッチ ８０送信")
             End If
         Catch ex As Exception
@@ -469,12 +477,12 @@ Public Class Form1
     Private Sub Sw9_Click(sender As Object, e As EventArgs) Handles Sw9.Click
         Try
             If Sw9.BackColor = Color.Blue Then
-                Sw9.BackColor = Color.Red
                 SerialPort1.WriteLine("S91" & vbCrLf)
+                Sw9.BackColor = Color.Red
                 Voice("スイッチ ９１送信")
             Else
-                Sw9.BackColor = Color.Blue
                 SerialPort1.WriteLine("S90" & vbCrLf)
+                Sw9.BackColor = Color.Blue
                 Voice("スイッチ ９０送信")
             End If
         Catch ex As Exception
@@ -707,9 +715,16 @@ Public Class Form1
     '　受信イベント
     '-------------------------------------------------------------------------
     Private Sub SerialPort1_DataReceived(sender As Object, e As SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
-        Dim SerialIN As String = ""
+        ' What follows the last reply is kept for the next read, as it may be the start of a reply.
+        Static SerialIN As String = ""
         ' Any error in this handler is skipped and execution continues at the next statement.
         On Error Resume Next
+        ' DataReceived is raised on a thread of the port's own; the handler runs again on the
+        ' form's thread, which owns the controls.
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New SerialDataReceivedEventHandler(AddressOf SerialPort1_DataReceived), sender, e)
+            Exit Sub
+        End If
         If SerialPort1.IsOpen = False Then
             TabPage1.BackColor = Color.Red
             Exit Sub
@@ -717,17 +732,17 @@ Public Class Form1
         ' 受信データあり
         While SerialPort1.BytesToRead
             ' ReadExisting takes everything buffered, so one pass may hold several replies or only
-            ' part of one.
-            SerialIN = SerialPort1.ReadExisting         'シリアルポートからデータを受信する
+            ' part of one. It is added to what was kept from the last read.
+            SerialIN &= SerialPort1.ReadExisting         'シリアルポートからデータを受信する
 
             ' 待ち受ける文字列のパターン
             If Regex.IsMatch(SerialIN, "R\d{2}") Then
 
-                ' The reply is R, switch digit, state digit, decoded from characters 2 and 3, so
-                ' it must start the received text. "R01" gives "01", Sw0 reported on, shown Brown;
-                ' "R00" shows it Blue. When one read holds several replies, only the first is
-                ' decoded.
-                Select Case Mid(SerialIN, 2, 2)
+                ' Each reply is R, switch digit, state digit, wherever it stands in the text, and
+                ' is decoded from its characters 2 and 3. "R01" gives "01", Sw0 reported on, shown
+                ' Brown; "R00" shows it Blue.
+                For Each Reply As Match In Regex.Matches(SerialIN, "R\d{2}")
+                Select Case Mid(Reply.Value, 2, 2)
                     Case "00"
                         Sw0.BackColor = Color.Blue
                     Case "01"
@@ -772,9 +787,12 @@ Public Class Form1
                     Case "91"
                         Sw9.BackColor = Color.Brown
                 End Select
+                Next
+                SerialIN = Regex.Replace(SerialIN, "^.*R\d{2}", "", RegexOptions.Singleline)
 
             Else
-                SerialIN = Mid(SerialIN, 2)
+                ' No whole reply yet: what comes before its R is dropped.
+                SerialIN = Mid(SerialIN, InStr(SerialIN & "R", "R"))
             End If
 
         End While

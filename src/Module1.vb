@@ -13,14 +13,18 @@ Module Module1
 
         VoiceText = Vo
 
+        ' The text is handed to the thread, so a notice that follows at once does not replace it.
         Dim mainThread As Thread = New Thread(AddressOf ThreadMethod)
-        mainThread.Start()
+        mainThread.Start(Vo)
     End Sub
-    Friend Sub ThreadMethod()
+    Friend Sub ThreadMethod(Vo As Object)
 
         On Error Resume Next
 
-        Sp_Voice.Speak(VoiceText)
+        ' One synthesizer serves all threads, so notices are spoken one at a time.
+        SyncLock Sp_Voice
+            Sp_Voice.Speak(Vo)
+        End SyncLock
     End Sub
 
     Public Function StrCount(ByVal ss1 As String, ByVal ss2 As String) As Integer

@@ -160,6 +160,11 @@ Public Class Form1Tests
         Assert.Equal(1, BoxesClosed)
         Assert.Equal(Color.Red, form.TabPage1.BackColor)
         WaitFor(Function() Spoken.ToString().Contains("コムポートが正しくありません"))
+
+        ' Two notices close together are both spoken.
+        form.Voice("通知１")
+        form.Voice("通知２")
+        WaitFor(Function() Spoken.ToString().Contains("通知１") AndAlso Spoken.ToString().Contains("通知２"))
     End Sub
 
     <Fact>
@@ -190,6 +195,19 @@ Public Class Form1Tests
         form.SerialPort1.WriteLine("S40")
         ReceiveReply(form)
         Assert.Equal(Color.Blue, form.Sw4.BackColor)
+
+        ' Two replies in one read, handed on from a thread of the port's own as on Windows, colour
+        ' both switches, on the form's thread.
+        form.Sw1.PerformClick()
+        form.Sw2.PerformClick()
+        Dim colouredOn As Integer = 0
+        AddHandler form.Sw2.BackColorChanged, Sub() colouredOn = Threading.Thread.CurrentThread.ManagedThreadId
+        WaitFor(Function() form.SerialPort1.BytesToRead >= 10)
+        Dim port As New Threading.Thread(Sub() CallPrivate(form, "SerialPort1_DataReceived", form.SerialPort1, Nothing))
+        port.Start()
+        WaitFor(Function() form.Sw2.BackColor = Color.Brown)
+        Assert.Equal(Color.Brown, form.Sw1.BackColor)
+        Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, colouredOn)
     End Sub
 
     <Fact>
