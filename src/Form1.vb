@@ -21,7 +21,6 @@ Public Class Form1
     ''' Holds "" until Load finishes. The change handlers check it before saving.
     ''' </summary>
     Friend StartChk As String = ""
-    Dim VoiceText As String = ""
     Friend Sp As New Speech.Synthesis.SpeechSynthesizer
 
     '-------------------------------------------------------------------------
@@ -31,7 +30,6 @@ Public Class Form1
         ' Speak blocks until the speech ends, so it runs on its own thread to keep the form
         ' responsive. Errors on that thread are ignored.
         On Error Resume Next
-        VoiceText = Vo
         ' The text is handed to the thread, so a notice that follows at once does not replace it.
         Dim t As New System.Threading.Thread(AddressOf ThreadMethod)
         t.Start(Vo)

@@ -2,7 +2,6 @@ Imports System.Speech.Synthesis
 Imports System.Threading
 
 Module Module1
-    Private VoiceText As String = ""
     Friend Sp_Voice As SpeechSynthesizer = New SpeechSynthesizer()
     'JPによる読み上げ
     Friend Sub Voice(Vo As String)
@@ -10,8 +9,6 @@ Module Module1
         If Form1.Check_Voice.Checked = True Then Exit Sub '伝達通知を読み上げないのであれば終了
 
         On Error Resume Next
-
-        VoiceText = Vo
 
         ' The text is handed to the thread, so a notice that follows at once does not replace it.
         Dim mainThread As Thread = New Thread(AddressOf ThreadMethod)
