@@ -67,7 +67,7 @@ Public Class Form1
 
         Try
 
-            Call But_ToKankyou_Click()          '使用環境を保存
+            Call WriteKankyou()          '使用環境を保存
             ' DTR is dropped before the port is closed.
             SerialPort1.DtrEnable = False
             SerialPort1.Close()
@@ -101,7 +101,7 @@ Public Class Form1
         Try
             If e.KeyCode = Keys.Enter Then
                 ' Enter saves the port number or rate to the file. It does not reopen the port.
-                Call But_ToKankyou_Click()
+                Call WriteKankyou()
             End If
 
         Catch ex As Exception
@@ -121,14 +121,14 @@ Public Class Form1
         Dim fs As System.IO.StreamReader = Nothing
         Try
             ' Ful_name is relative, so the file is looked up in the current working directory. The
-            ' encoding must match the one used by But_ToKankyou_Click. A missing or unreadable
+            ' encoding must match the one used by WriteKankyou. A missing or unreadable
             ' file lands in the Catch, is announced and shown, and the port open below still runs
             ' with the field values.
             fs = New System.IO.StreamReader(Ful_name, System.Text.Encoding.GetEncoding("Shift-JIS"))
             Do Until fs.Peek() < 0
                 fkey = fs.ReadLine
                 ' Only lines starting with "<" are records, so the header written by
-                ' But_ToKankyou_Click is skipped. Each record must stay on one line because it is
+                ' WriteKankyou is skipped. Each record must stay on one line because it is
                 ' read with ReadLine.
                 If Mid(fkey, 1, 1) = "<" Then
 
@@ -501,7 +501,7 @@ Public Class Form1
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw0.Text)
                     ' The name is saved at once so it survives a restart.
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -521,7 +521,7 @@ Public Class Form1
                     Sw1.Text = InputBox(Sw1.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw1.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -539,7 +539,7 @@ Public Class Form1
                     Sw2.Text = InputBox(Sw2.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw2.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -557,7 +557,7 @@ Public Class Form1
                     Sw3.Text = InputBox(Sw3.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw3.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -575,7 +575,7 @@ Public Class Form1
                     Sw4.Text = InputBox(Sw4.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw4.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -593,7 +593,7 @@ Public Class Form1
                     Sw5.Text = InputBox(Sw5.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw5.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -611,7 +611,7 @@ Public Class Form1
                     Sw6.Text = InputBox(Sw6.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw6.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -629,7 +629,7 @@ Public Class Form1
                     Sw7.Text = InputBox(Sw7.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw7.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -647,7 +647,7 @@ Public Class Form1
                     Sw8.Text = InputBox(Sw8.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw8.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -665,7 +665,7 @@ Public Class Form1
                     Sw9.Text = InputBox(Sw9.Text & " を変更します。" & vbCrLf & vbCrLf & _
                                           "変更する新しい名前を記入してください。" & vbCrLf & vbCrLf & _
                                           "終了後に環境に登録します。", "スイッチ名変更", Sw9.Text)
-                    Call But_ToKankyou_Click()
+                    Call WriteKankyou()
                 Case Else
             End Select
         Catch ex As Exception
@@ -686,7 +686,7 @@ Public Class Form1
         Else
             Me.TopMost = False
         End If
-        Call But_ToKankyou_Click()
+        Call WriteKankyou()
     End Sub
 
     '-------------------------------------------------------------------------
@@ -696,7 +696,7 @@ Public Class Form1
         ' Every edit saves the whole settings file, one keystroke at a time. The startup guard is
         ' the same as in Check_TopDisp_CheckedChanged.
         If StartChk = "" Then Exit Sub
-        Call But_ToKankyou_Click()
+        Call WriteKankyou()
     End Sub
 
     '-------------------------------------------------------------------------
@@ -706,7 +706,7 @@ Public Class Form1
         ' Every edit saves the whole file. The new rate is applied only when the port is next
         ' opened.
         If StartChk = "" Then Exit Sub
-        Call But_ToKankyou_Click()
+        Call WriteKankyou()
     End Sub
 
     '-------------------------------------------------------------------------
@@ -813,7 +813,7 @@ Public Class Form1
     '　数値はデータ内容の文字サイズを記入します。
     '--------------------------------------------------------
 
-    Private Sub But_ToKankyou_Click()
+    Private Sub WriteKankyou()
         ' Header lines must not start with "<", or ReadKankyou would treat them as records.
         Dim kankyou_settei As String = "ＢＧＡｓｗ：環境設定 ADIFファイル" & vbCrLf _
                                  & "設定内容  <コマンド名:データ文字数>データ内容<終了コマンド>" & vbCrLf _

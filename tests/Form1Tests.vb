@@ -38,7 +38,7 @@ Public Class Form1Tests
         Directory.Delete(Folder, True)
     End Sub
 
-    ' CONFIG.ADI in the form that But_ToKankyou_Click writes, from pairs of tag and value.
+    ' CONFIG.ADI in the form that WriteKankyou writes, from pairs of tag and value.
     Private Sub WriteConfig(ParamArray tagsAndValues() As String)
         Dim text As String = "header 1" & vbCrLf & "header 2" & vbCrLf & "---"
         For i As Integer = 0 To tagsAndValues.Length - 1 Step 2
