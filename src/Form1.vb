@@ -63,7 +63,7 @@ Public Class Form1
     '--------------------------------------------------------
     '　クローシングイベント
     '--------------------------------------------------------
-    Friend Sub BGALOG_FormClosing(sender As Object, e As EventArgs) Handles MyBase.FormClosing
+    Friend Sub BGAsw_FormClosing(sender As Object, e As EventArgs) Handles MyBase.FormClosing
 
         Try
 
