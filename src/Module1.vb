@@ -11,8 +11,8 @@ Module Module1
         On Error Resume Next
 
         ' The text is handed to the thread, so a notice that follows at once does not replace it.
-        Dim mainThread As Thread = New Thread(AddressOf ThreadMethod)
-        mainThread.Start(Vo)
+        Dim voiceThread As Thread = New Thread(AddressOf ThreadMethod)
+        voiceThread.Start(Vo)
     End Sub
     Friend Sub ThreadMethod(Vo As Object)
 
