@@ -6,7 +6,8 @@ root=$(cd "$(dirname "$0")" && pwd)
 dotnet build "$root/src" -nologo -v q
 cd "$root/src/bin/Debug/net48"
 port=$(grep -ao '<PortNo:[0-9]*>[0-9]*' CONFIG.ADI | sed 's/.*>//')
-bash "$root/stubs/switch-device.sh" "COM${port:-3}" &
+port=COM${port:-3}
+bash "$root/stubs/switch-device.sh" "$port" &
 trap "kill $!" EXIT
-for i in $(seq 50); do [ -e "COM${port:-3}" ] && break; sleep 0.1; done
+for i in $(seq 50); do [ -e "$port" ] && break; sleep 0.1; done
 bash "$root/stubs/preload.sh" mono PriteTix.exe
